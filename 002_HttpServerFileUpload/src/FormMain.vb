@@ -210,7 +210,7 @@ Public Class FormMain
          CheckSimulateUpload.Text = "Test seulement"
          TextFileCheckBox.Text = "Remplacer fichier distant"
       End If
-      Me.Text = Me.Text + " - v" + System.Diagnostics.Process.GetCurrentProcess.MainModule.FileVersionInfo.FileVersion + " (" + ScriptEZ.GetCurrentProcessId.ToString + ")"
+      Me.Text = Me.Text + " - v" + System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath).FileVersion + " (" + ScriptEZ.GetCurrentProcessId.ToString + ")"
       objArgs = GetCommandLine(ff, 10)
       ' Both the file and the server URL are needed; with a single argument nothing is preset.
       If (ff >= 2) Then
