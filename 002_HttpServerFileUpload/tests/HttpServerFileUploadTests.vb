@@ -10,7 +10,6 @@ Namespace HttpServerFileUpload
       Private ReadOnly remote As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
       Private ReadOnly localFile As String = Path.Combine(remote & " local", "My File.bin")
       Private ReadOnly contents(150000) As Byte
-      Private ReadOnly port As Integer
       Private ReadOnly url As String
       Private ReadOnly server As Process
 
@@ -22,7 +21,7 @@ Namespace HttpServerFileUpload
          File.Delete(journal)
          Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
          probe.Start()
-         port = CType(probe.LocalEndpoint, IPEndPoint).Port
+         Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
          probe.Stop()
          url = "http://localhost:" & port
          server = Start("HttpServer.exe", """" & remote & """ " & port)
