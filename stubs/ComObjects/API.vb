@@ -93,16 +93,17 @@ Namespace SCRIPTEZLib
          Dim remoteName As String = newName
          If remoteName = "" Then remoteName = localFile.Substring(localFile.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1)
          If remoteFolder <> "" Then remoteName = remoteFolder & "/" & remoteName
+         Dim escapedName As String = Uri.EscapeDataString(remoteName)
          Try
             Using local As FileStream = File.OpenRead(localFile)
-               Dim offset As Long = RemoteLength(url & "/" & Uri.EscapeDataString(remoteName).Replace("%2F", "/"))
+               Dim offset As Long = RemoteLength(url & "/" & escapedName.Replace("%2F", "/"))
                If offset >= local.Length Then Return 0
                local.Position = offset
                Dim append As Integer = If(offset > 0, 1, 0)
                Dim chunk(CHUNK_SIZE - 1) As Byte
                Dim count As Integer = local.Read(chunk, 0, CHUNK_SIZE)
                Do While count > 0
-                  If Not simulate Then SendChunk(url, "Filename=" & Uri.EscapeDataString(remoteName) & "&Append=" & append & "&Contents=", chunk, count)
+                  If Not simulate Then SendChunk(url, "Filename=" & escapedName & "&Append=" & append & "&Contents=", chunk, count)
                   append = 1
                   count = local.Read(chunk, 0, CHUNK_SIZE)
                Loop
