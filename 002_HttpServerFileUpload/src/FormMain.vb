@@ -85,6 +85,8 @@ Public Class FormMain
          ff = Split(filename, "\")
          ' The timer starts before the remote delete, so the reported time includes it.
          ts_before = ScriptEZ.GetTimeStampEx(0)
+         ' An upload call that raises leaves this value, so it is reported as failed.
+         result = -1
 
          ' The click handlers and /test uncheck this box whenever simulation is turned on, so the
          ' remote delete below does not run together with "|sim".
@@ -92,7 +94,7 @@ Public Class FormMain
             '---------- Replace file option --------------------------
             If (HttpTextBox.Text.IndexOf(">") > 0) Then
                ' Distant folder specified.
-               objFile = ScriptEZ.OpenHttpFile(HttpTextBox.Text.Split(">")(0), ":filedelete:" & "?" & HttpTextBox.Text.Split(">")(1) + "/" & ff(ff.Length - 1), 0)
+               objFile = ScriptEZ.OpenHttpFile(HttpTextBox.Text.Split(">")(0), ":filedelete:" & "?" & HttpTextBox.Text.Split(">")(1) + "/" & IIf(new_filename.Length > 0, new_filename, ff(ff.Length - 1)), 0)
                ScriptEZ.CloseHttpFile(objFile)
                If (new_filename.Length <= 0) Then
                   ' Simulation is requested by appending "|sim" to the local path.
@@ -101,7 +103,7 @@ Public Class FormMain
                   result = ScriptEZ.HttpServerFileUploadExAsNew(HttpTextBox.Text.Split(">")(0), filename + IIf(CheckSimulateUpload.Checked, "|sim", ""), new_filename, HttpTextBox.Text.Split(">")(1), 1)
                End If
             Else
-               objFile = ScriptEZ.OpenHttpFile(HttpTextBox.Text, ":filedelete:" & "?" & ff(ff.Length - 1), 0)
+               objFile = ScriptEZ.OpenHttpFile(HttpTextBox.Text, ":filedelete:" & "?" & IIf(new_filename.Length > 0, new_filename, ff(ff.Length - 1)), 0)
                ScriptEZ.CloseHttpFile(objFile)
                If (new_filename.Length <= 0) Then
                   result = ScriptEZ.HttpServerFileUpload(HttpTextBox.Text, filename + IIf(CheckSimulateUpload.Checked, "|sim", ""), 1)
@@ -178,6 +180,7 @@ Public Class FormMain
          ' kept. It is written only after a file was chosen.
          txtfile = objLogFile.OpenTextFile(My.Application.Info.DirectoryPath & "\HttpSite.jnl", 2, True)
          txtfile.WriteLine(HttpTextBox.Text)
+         txtfile.Close()
          txtfile = Nothing
          Me.Close()
 
@@ -198,6 +201,7 @@ Public Class FormMain
       ' stays.
       txtfile = objLogFile.OpenTextFile(My.Application.Info.DirectoryPath & "\HttpSite.jnl", 1)
       HttpTextBox.Text = txtfile.ReadLine
+      txtfile.Close()
       txtfile = Nothing
       If (ScriptEZ Is Nothing) Then
          ScriptEZ = CreateObject(SCRIPTEZ_API)

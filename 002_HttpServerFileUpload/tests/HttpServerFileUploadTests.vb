@@ -39,6 +39,9 @@ Namespace HttpServerFileUpload
          info.UseShellExecute = False
          info.RedirectStandardOutput = True
          info.EnvironmentVariables("MONO_IOMAP") = "all"
+         ' CreateObject loads every assembly of this folder, which an install's folder lacks: a larger
+         ' nursery keeps that from collecting, and so closing, what the program leaves open.
+         info.EnvironmentVariables("MONO_GC_PARAMS") = "nursery-size=16m"
          Return Process.Start(info)
       End Function
 
@@ -179,11 +182,13 @@ Namespace HttpServerFileUpload
       ' Job 8
       <Fact>
       Public Sub ANameThatIsNoSwitchIsTheNewRemoteName()
+         PutRemote("My File.bin", contents)
+         PutRemote("New Name.bin", New Byte(200000) {})
          Run(url, """New Name.bin""")
          Assert.Equal(contents, ReadRemote("New Name.bin"))
          Run(url, "Other.bin /test")
          Run(url, "Third.bin /resume")
-         Assert.Equal(New String() {"New Name.bin", "Third.bin"}, Directory.GetFiles(remote).Select(AddressOf Path.GetFileName).OrderBy(Function(name) name))
+         Assert.Equal(New String() {"My File.bin", "New Name.bin", "Third.bin"}, Directory.GetFiles(remote).Select(AddressOf Path.GetFileName).OrderBy(Function(name) name))
       End Sub
 
       ' Job 9
@@ -208,6 +213,7 @@ Namespace HttpServerFileUpload
       ' Job 12
       <Fact>
       Public Sub KeepsTheLastServerForTheNextStart()
+         Run(url & ">sub", "/test")
          Run(url, "/test")
          Assert.Equal(url & vbCrLf, File.ReadAllText(journal))
          Using form As New FormMain()

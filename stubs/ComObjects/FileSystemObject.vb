@@ -13,25 +13,27 @@ Namespace Scripting
       End Function
    End Class
 
-   ' Holds no file open, since the form never closes it: the lines are read at the opening, and
-   ' each written line goes through at once.
+   ' Holds the file open from the opening until Close.
    Public Class TextStream
-      Private ReadOnly path As String
-      Private ReadOnly lines As New Queue(Of String)
+      Private ReadOnly reader As StreamReader
+      Private ReadOnly writer As StreamWriter
 
       Public Sub New(ByVal path As String, ByVal mode As Integer, ByVal create As Boolean)
-         Me.path = path
          If Not File.Exists(path) And Not create Then Throw New FileNotFoundException("File not found", path)
-         If mode = 2 Or Not File.Exists(path) Then File.WriteAllText(path, "")
-         If mode = 1 Then lines = New Queue(Of String)(File.ReadAllLines(path))
+         If mode = 1 Then reader = New StreamReader(path) Else writer = New StreamWriter(path, mode = 8)
       End Sub
 
       Public Function ReadLine() As String
-         Return lines.Dequeue()
+         Return reader.ReadLine()
       End Function
 
       Public Sub WriteLine(ByVal text As String)
-         File.AppendAllText(path, text & vbCrLf)
+         writer.Write(text & vbCrLf)
+      End Sub
+
+      Public Sub Close()
+         If reader IsNot Nothing Then reader.Close()
+         If writer IsNot Nothing Then writer.Close()
       End Sub
    End Class
 End Namespace
