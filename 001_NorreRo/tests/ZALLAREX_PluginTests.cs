@@ -2,7 +2,7 @@ using Xunit;
 
 namespace NorreRo {
     public class ZALLAREX_PluginTests {
-        // Job 13: the host initializes the plug-in, then asks for what it kept.
+        // The host initializes the plug-in, then asks for what it kept.
         [Fact]
         public void QueryCommandReturnsTheRuntimeInfoKeptByOnInitialize() {
             ZALLAREX_Plugin plugin = new ZALLAREX_Plugin();

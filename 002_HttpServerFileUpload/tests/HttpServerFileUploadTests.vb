@@ -1,5 +1,5 @@
 Namespace HttpServerFileUpload
-   ' The jobs of HttpServerFileUpload, against the upload server stand-in on a free loopback port:
+   ' What HttpServerFileUpload does, against the upload server stand-in on a free loopback port:
    ' the form created and shown as the program shows it, or the program run under Mono with its
    ' arguments. One class, so that the tests don't run at once.
    Public Class HttpServerFileUploadTests
@@ -66,7 +66,6 @@ Namespace HttpServerFileUpload
          GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, New Object() {EventArgs.Empty})
       End Sub
 
-      ' Job 1
       <Fact>
       Public Sub OpensItsWindowWithVersionProcessIdAndOptionsMenu()
          Using form As New FormMain()
@@ -79,7 +78,6 @@ Namespace HttpServerFileUpload
          End Using
       End Sub
 
-      ' Job 2
       <Fact>
       Public Sub ShowsFrenchLabelsUnderAFrenchUILanguage()
          Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
@@ -96,7 +94,6 @@ Namespace HttpServerFileUpload
          End Try
       End Sub
 
-      ' Job 11
       <Fact>
       Public Sub OverwriteAndTestingOnlyExcludeEachOtherWhenClicked()
          Using form As New FormMain()
@@ -114,7 +111,6 @@ Namespace HttpServerFileUpload
          End Using
       End Sub
 
-      ' Job 3
       <Fact>
       Public Sub BrowseUploadsTheChosenFileAndCancelLeavesTheWindow()
          Using form As New FormMain(), chooser As New Timer()
@@ -145,7 +141,6 @@ Namespace HttpServerFileUpload
          End Using
       End Sub
 
-      ' Job 4
       <Fact>
       Public Sub PutsTheFileAndTheDeleteIntoTheFolderAfterTheGreaterThanSign()
          PutRemote("sub/dir/My File.bin", New Byte(200000) {})
@@ -153,7 +148,6 @@ Namespace HttpServerFileUpload
          Assert.Equal(contents, ReadRemote("sub/dir/My File.bin"))
       End Sub
 
-      ' Job 5
       <Fact>
       Public Sub OverwriteDeletesTheRemoteCopyThenUploads()
          PutRemote("My File.bin", New Byte(200000) {})
@@ -161,7 +155,6 @@ Namespace HttpServerFileUpload
          Assert.Equal(contents, ReadRemote("My File.bin"))
       End Sub
 
-      ' Job 6
       <Fact>
       Public Sub ResumeCompletesAShorterRemoteCopyAndKeepsAFullOne()
          PutRemote("My File.bin", contents.Take(70000).ToArray())
@@ -171,7 +164,6 @@ Namespace HttpServerFileUpload
          Assert.Equal(contents, ReadRemote("My File.bin"))
       End Sub
 
-      ' Job 7
       <Fact>
       Public Sub TestDeletesAndWritesNothing()
          PutRemote("My File.bin", contents.Take(70000).ToArray())
@@ -179,7 +171,6 @@ Namespace HttpServerFileUpload
          Assert.Equal(contents.Take(70000).ToArray(), ReadRemote("My File.bin"))
       End Sub
 
-      ' Job 8
       <Fact>
       Public Sub ANameThatIsNoSwitchIsTheNewRemoteName()
          PutRemote("My File.bin", contents)
@@ -191,7 +182,6 @@ Namespace HttpServerFileUpload
          Assert.Equal(New String() {"My File.bin", "New Name.bin", "Third.bin"}, Directory.GetFiles(remote).Select(AddressOf Path.GetFileName).OrderBy(Function(name) name))
       End Sub
 
-      ' Job 9
       <Fact>
       Public Sub ReportsAFailureWhenTheServerCannotBeReached()
          server.Kill()
@@ -199,7 +189,6 @@ Namespace HttpServerFileUpload
          Assert.StartsWith("Uploading process failed:", Run(url, "/resume"))
       End Sub
 
-      ' Job 10
       <Fact>
       Public Sub KeepsTheWindowWithoutALocalFileOrWithASingleArgument()
          For Each arguments As String In New String() {"""" & localFile & ".missing"" " & url, """" & localFile & """"}
@@ -210,7 +199,6 @@ Namespace HttpServerFileUpload
          Assert.Empty(Directory.GetFiles(remote))
       End Sub
 
-      ' Job 12
       <Fact>
       Public Sub KeepsTheLastServerForTheNextStart()
          Run(url & ">sub", "/test")
