@@ -30,10 +30,10 @@ Partial Class FormMain
       Me.Browse = New System.Windows.Forms.Button()
       Me.TextFileCheckBox = New System.Windows.Forms.CheckBox()
       Me.CheckSimulateUpload = New System.Windows.Forms.CheckBox()
-      Me.CmdlibneOptions = New System.Windows.Forms.ContextMenuStrip(Me.components)
+      Me.CmdLineOptions = New System.Windows.Forms.ContextMenuStrip(Me.components)
       Me.FullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
       Me.CommandLineOptionsHttpServerFileUploadexefullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem = New System.Windows.Forms.ToolStripComboBox()
-      Me.CmdlibneOptions.SuspendLayout()
+      Me.CmdLineOptions.SuspendLayout()
       Me.SuspendLayout()
       '
       'HttpLabel
@@ -100,11 +100,11 @@ Partial Class FormMain
       Me.CheckSimulateUpload.Text = "Testing only"
       Me.CheckSimulateUpload.UseVisualStyleBackColor = False
       '
-      'CmdlibneOptions
+      'CmdLineOptions
       '
-      Me.CmdlibneOptions.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem, Me.CommandLineOptionsHttpServerFileUploadexefullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem})
-      Me.CmdlibneOptions.Name = "CmdlibneOptions"
-      Me.CmdlibneOptions.Size = New System.Drawing.Size(791, 75)
+      Me.CmdLineOptions.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem, Me.CommandLineOptionsHttpServerFileUploadexefullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem})
+      Me.CmdLineOptions.Name = "CmdLineOptions"
+      Me.CmdLineOptions.Size = New System.Drawing.Size(791, 75)
       '
       'FullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem
       '
@@ -137,7 +137,7 @@ Partial Class FormMain
       Me.BackgroundImage = My.Resources.Resources.Background
       Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
       Me.ClientSize = New System.Drawing.Size(623, 83)
-      Me.ContextMenuStrip = Me.CmdlibneOptions
+      Me.ContextMenuStrip = Me.CmdLineOptions
       Me.Controls.Add(Me.CheckSimulateUpload)
       Me.Controls.Add(Me.TextFileCheckBox)
       Me.Controls.Add(Me.Browse)
@@ -151,7 +151,7 @@ Partial Class FormMain
       Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
       Me.Text = "HttpServer File Uploader (c) 2020"
       Me.TransparencyKey = System.Drawing.Color.Navy
-      Me.CmdlibneOptions.ResumeLayout(False)
+      Me.CmdLineOptions.ResumeLayout(False)
       Me.ResumeLayout(False)
       Me.PerformLayout()
 
@@ -161,7 +161,7 @@ Partial Class FormMain
    Friend WithEvents Browse As System.Windows.Forms.Button
    Friend WithEvents TextFileCheckBox As System.Windows.Forms.CheckBox
    Friend WithEvents CheckSimulateUpload As System.Windows.Forms.CheckBox
-   Friend WithEvents CmdlibneOptions As System.Windows.Forms.ContextMenuStrip
+   Friend WithEvents CmdLineOptions As System.Windows.Forms.ContextMenuStrip
    Friend WithEvents FullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
    Friend WithEvents CommandLineOptionsHttpServerFileUploadexefullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem As System.Windows.Forms.ToolStripComboBox
 
