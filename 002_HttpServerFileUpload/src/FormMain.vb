@@ -14,9 +14,9 @@ Public Class FormMain
    Public Function GetCommandLine(ByRef n As Long, Optional ByVal MaxArgs As Long = 10) As Array
       'its return value is the argument array, while n is the number of arguments
       Dim Args As Object = New Object(MaxArgs) {}
-      Dim c As Object, b As Object, l As Object, inInsideQuote As Object, k As Object
+      Dim c As Object, b As Object, l As Object, inArgument As Object, k As Object
       Dim s As Object = 0
-      inInsideQuote = False
+      inArgument = False
       b = Command()
       l = Len(b)
       Dim i As Object = 0
@@ -31,7 +31,7 @@ Public Class FormMain
          ' inside the argument. Example: "a b" c gives Args(1) = a b and Args(2) = c.
          If (c <> " " And c <> vbTab) Or (i > 0 And i < 2) Then
             ' Neither a space nor a tab, or inside quotes.
-            If Not inInsideQuote Then
+            If Not inArgument Then
                ' If previous character was a space or a tab,
                ' this is the start of the next argument.
                If s = MaxArgs Then
@@ -39,13 +39,13 @@ Public Class FormMain
                   Exit For
                Else
                   s = s + 1
-                  inInsideQuote = True
+                  inArgument = True
                End If
             End If
             ' Build up argument, skipping over quotes.
             Args(s) = Args(s) & Replace(c, """", "")
          Else
-            inInsideQuote = False
+            inArgument = False
             i = 0
          End If
       Next k
