@@ -194,7 +194,7 @@ Public Class FormMain
    End Sub
 
    Private Sub FormMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-      Dim ff As Long, objLogFile, txtfile As Object, UserLang As Object
+      Dim argCount As Long, objLogFile, txtfile As Object, UserLang As Object
       On Error Resume Next
       objLogFile = CreateObject("Scripting.FileSystemObject")
       ' If the journal is missing, Resume Next skips the errors and the designer default URL
@@ -215,9 +215,9 @@ Public Class FormMain
          TextFileCheckBox.Text = "Remplacer fichier distant"
       End If
       Me.Text = Me.Text + " - v" + System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath).FileVersion + " (" + ScriptEZ.GetCurrentProcessId.ToString + ")"
-      objArgs = GetCommandLine(ff, 10)
+      objArgs = GetCommandLine(argCount, 10)
       ' Both the file and the server URL are needed; with a single argument nothing is preset.
-      If (ff >= 2) Then
+      If (argCount >= 2) Then
          ' Forward slashes become backslashes so that the Split on "\" in Browse_Click yields the
          ' bare file name.
          filename = objArgs(1).Replace("/", "\")
@@ -226,7 +226,7 @@ Public Class FormMain
          ' With exactly three arguments the third is a switch or, if it matches none of them, the
          ' new remote name. With four or more, the third is the new name and the fourth the
          ' switch; later arguments are ignored.
-         If (ff = 3) Then
+         If (argCount = 3) Then
             If (objArgs(3) = "/resume") Then TextFileCheckBox.Checked = False
             If (objArgs(3) = "/overwrite") Then TextFileCheckBox.Checked = True
             If (objArgs(3) = "/test") Then
@@ -236,7 +236,7 @@ Public Class FormMain
             If (objArgs(3) <> "/test" And objArgs(3) <> "/resume" And objArgs(3) <> "/overwrite") Then
                new_filename = objArgs(3)
             End If
-         ElseIf (ff >= 4) Then
+         ElseIf (argCount >= 4) Then
             new_filename = objArgs(3)
             If (objArgs(4) = "/resume") Then TextFileCheckBox.Checked = False
             If (objArgs(4) = "/overwrite") Then TextFileCheckBox.Checked = True
