@@ -28,7 +28,7 @@ Partial Class FormMain
       Me.HttpLabel = New System.Windows.Forms.Label()
       Me.HttpTextBox = New System.Windows.Forms.TextBox()
       Me.Browse = New System.Windows.Forms.Button()
-      Me.TextFileCheckBox = New System.Windows.Forms.CheckBox()
+      Me.OverwriteCheckBox = New System.Windows.Forms.CheckBox()
       Me.CheckSimulateUpload = New System.Windows.Forms.CheckBox()
       Me.CmdLineOptions = New System.Windows.Forms.ContextMenuStrip(Me.components)
       Me.FullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -72,20 +72,20 @@ Partial Class FormMain
       Me.Browse.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
       Me.Browse.UseVisualStyleBackColor = True
       '
-      'TextFileCheckBox
+      'OverwriteCheckBox
       '
-      Me.TextFileCheckBox.AutoSize = True
-      Me.TextFileCheckBox.BackColor = System.Drawing.Color.Transparent
-      Me.TextFileCheckBox.Checked = True
-      Me.TextFileCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
-      Me.TextFileCheckBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 11.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-      Me.TextFileCheckBox.ForeColor = System.Drawing.Color.DarkOrange
-      Me.TextFileCheckBox.Location = New System.Drawing.Point(7, 54)
-      Me.TextFileCheckBox.Name = "TextFileCheckBox"
-      Me.TextFileCheckBox.Size = New System.Drawing.Size(184, 22)
-      Me.TextFileCheckBox.TabIndex = 3
-      Me.TextFileCheckBox.Text = "Overwrite remote file"
-      Me.TextFileCheckBox.UseVisualStyleBackColor = False
+      Me.OverwriteCheckBox.AutoSize = True
+      Me.OverwriteCheckBox.BackColor = System.Drawing.Color.Transparent
+      Me.OverwriteCheckBox.Checked = True
+      Me.OverwriteCheckBox.CheckState = System.Windows.Forms.CheckState.Checked
+      Me.OverwriteCheckBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 11.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+      Me.OverwriteCheckBox.ForeColor = System.Drawing.Color.DarkOrange
+      Me.OverwriteCheckBox.Location = New System.Drawing.Point(7, 54)
+      Me.OverwriteCheckBox.Name = "OverwriteCheckBox"
+      Me.OverwriteCheckBox.Size = New System.Drawing.Size(184, 22)
+      Me.OverwriteCheckBox.TabIndex = 3
+      Me.OverwriteCheckBox.Text = "Overwrite remote file"
+      Me.OverwriteCheckBox.UseVisualStyleBackColor = False
       '
       'CheckSimulateUpload
       '
@@ -139,7 +139,7 @@ Partial Class FormMain
       Me.ClientSize = New System.Drawing.Size(623, 83)
       Me.ContextMenuStrip = Me.CmdLineOptions
       Me.Controls.Add(Me.CheckSimulateUpload)
-      Me.Controls.Add(Me.TextFileCheckBox)
+      Me.Controls.Add(Me.OverwriteCheckBox)
       Me.Controls.Add(Me.Browse)
       Me.Controls.Add(Me.HttpTextBox)
       Me.Controls.Add(Me.HttpLabel)
@@ -159,7 +159,7 @@ Partial Class FormMain
    Friend WithEvents HttpLabel As System.Windows.Forms.Label
    Friend WithEvents HttpTextBox As System.Windows.Forms.TextBox
    Friend WithEvents Browse As System.Windows.Forms.Button
-   Friend WithEvents TextFileCheckBox As System.Windows.Forms.CheckBox
+   Friend WithEvents OverwriteCheckBox As System.Windows.Forms.CheckBox
    Friend WithEvents CheckSimulateUpload As System.Windows.Forms.CheckBox
    Friend WithEvents CmdLineOptions As System.Windows.Forms.ContextMenuStrip
    Friend WithEvents FullpathFilenameHttpServerURLtestresumeoverwriteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

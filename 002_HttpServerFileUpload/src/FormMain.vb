@@ -90,7 +90,7 @@ Public Class FormMain
 
          ' The click handlers and /test uncheck this box whenever simulation is turned on, so the
          ' remote delete below does not run together with "|sim".
-         If TextFileCheckBox.Checked Then
+         If OverwriteCheckBox.Checked Then
             '---------- Replace file option --------------------------
             If (HttpTextBox.Text.IndexOf(">") > 0) Then
                ' Distant folder specified.
@@ -212,7 +212,7 @@ Public Class FormMain
       If (UserLang = 1036 Or UserLang = 2060 Or UserLang = 3084 Or UserLang = 5132 Or UserLang = 4108) Then
          Browse.Text = "Aller chercher un fichier..."
          CheckSimulateUpload.Text = "Test seulement"
-         TextFileCheckBox.Text = "Remplacer fichier distant"
+         OverwriteCheckBox.Text = "Remplacer fichier distant"
       End If
       Me.Text = Me.Text + " - v" + System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath).FileVersion + " (" + ScriptEZ.GetCurrentProcessId.ToString + ")"
       objArgs = GetCommandLine(argCount, 10)
@@ -227,22 +227,22 @@ Public Class FormMain
          ' new remote name. With four or more, the third is the new name and the fourth the
          ' switch; later arguments are ignored.
          If (argCount = 3) Then
-            If (objArgs(3) = "/resume") Then TextFileCheckBox.Checked = False
-            If (objArgs(3) = "/overwrite") Then TextFileCheckBox.Checked = True
+            If (objArgs(3) = "/resume") Then OverwriteCheckBox.Checked = False
+            If (objArgs(3) = "/overwrite") Then OverwriteCheckBox.Checked = True
             If (objArgs(3) = "/test") Then
                CheckSimulateUpload.Checked = True
-               TextFileCheckBox.Checked = False
+               OverwriteCheckBox.Checked = False
             End If
             If (objArgs(3) <> "/test" And objArgs(3) <> "/resume" And objArgs(3) <> "/overwrite") Then
                new_filename = objArgs(3)
             End If
          ElseIf (argCount >= 4) Then
             new_filename = objArgs(3)
-            If (objArgs(4) = "/resume") Then TextFileCheckBox.Checked = False
-            If (objArgs(4) = "/overwrite") Then TextFileCheckBox.Checked = True
+            If (objArgs(4) = "/resume") Then OverwriteCheckBox.Checked = False
+            If (objArgs(4) = "/overwrite") Then OverwriteCheckBox.Checked = True
             If (objArgs(4) = "/test") Then
                CheckSimulateUpload.Checked = True
-               TextFileCheckBox.Checked = False
+               OverwriteCheckBox.Checked = False
             End If
          End If
          ' The upload starts on its own only when the local file exists; otherwise filename is
@@ -264,15 +264,15 @@ Public Class FormMain
    ''' <summary>
    ''' Overwrite and simulation exclude each other; unchecking either box leaves the other as it is.
    ''' </summary>
-   Private Sub TextFileCheckBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextFileCheckBox.Click
-      If (TextFileCheckBox.Checked) Then
+   Private Sub OverwriteCheckBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OverwriteCheckBox.Click
+      If (OverwriteCheckBox.Checked) Then
          CheckSimulateUpload.Checked = False
       End If
    End Sub
 
    Private Sub CheckSimulateUpload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckSimulateUpload.Click
       If (CheckSimulateUpload.Checked) Then
-         TextFileCheckBox.Checked = False
+         OverwriteCheckBox.Checked = False
 
       End If
 

@@ -87,7 +87,7 @@ Namespace HttpServerFileUpload
                form.Show()
                Assert.Equal("Aller chercher un fichier...", form.Controls("Browse").Text)
                Assert.Equal("Test seulement", form.Controls("CheckSimulateUpload").Text)
-               Assert.Equal("Remplacer fichier distant", form.Controls("TextFileCheckBox").Text)
+               Assert.Equal("Remplacer fichier distant", form.Controls("OverwriteCheckBox").Text)
             End Using
          Finally
             Threading.Thread.CurrentThread.CurrentUICulture = culture
@@ -98,7 +98,7 @@ Namespace HttpServerFileUpload
       Public Sub OverwriteAndTestingOnlyExcludeEachOtherWhenClicked()
          Using form As New FormMain()
             form.Show()
-            Dim overwrite As CheckBox = form.Controls("TextFileCheckBox"), testing As CheckBox = form.Controls("CheckSimulateUpload")
+            Dim overwrite As CheckBox = form.Controls("OverwriteCheckBox"), testing As CheckBox = form.Controls("CheckSimulateUpload")
             Click(testing)
             Assert.True(testing.Checked)
             Assert.False(overwrite.Checked)
